@@ -15,7 +15,7 @@ namespace landeDex
     using System.Runtime.InteropServices.ComTypes;
     using System.Threading;
 
-    internal sealed class __clsFTP_EventProvider : __clsFTP_Event, IDisposable
+    internal sealed class __clsFTP_EventProvider : IDisposable
     {
         /// <summary>
         /// Set only by the constructor; it is the source that Init queries for the connection
@@ -258,9 +258,8 @@ namespace landeDex
                             this.m_ConnectionPoint.Unadvise(tmpSinkHelper.m_dwCookie);
                             if (n == 1)
                             {
-                                // The last sink is gone, so the connection point is released. Both
-                                // fields are then nulled so that the next add_ runs Init again.
-                                Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                                // The last sink is gone: both fields are nulled so that the next
+                                // add_ runs Init again.
                                 this.m_ConnectionPoint = null;
                                 this.m_aEventSinkHelpers = null;
                             }
@@ -295,7 +294,6 @@ namespace landeDex
                             this.m_ConnectionPoint.Unadvise(tmpSinkHelper.m_dwCookie);
                             if (n == 1)
                             {
-                                Marshal.ReleaseComObject(this.m_ConnectionPoint);
                                 this.m_ConnectionPoint = null;
                                 this.m_aEventSinkHelpers = null;
                             }
@@ -330,7 +328,6 @@ namespace landeDex
                             this.m_ConnectionPoint.Unadvise(tmpSinkHelper.m_dwCookie);
                             if (n == 1)
                             {
-                                Marshal.ReleaseComObject(this.m_ConnectionPoint);
                                 this.m_ConnectionPoint = null;
                                 this.m_aEventSinkHelpers = null;
                             }
@@ -365,7 +362,6 @@ namespace landeDex
                             this.m_ConnectionPoint.Unadvise(tmpSinkHelper.m_dwCookie);
                             if (n == 1)
                             {
-                                Marshal.ReleaseComObject(this.m_ConnectionPoint);
                                 this.m_ConnectionPoint = null;
                                 this.m_aEventSinkHelpers = null;
                             }
@@ -400,7 +396,6 @@ namespace landeDex
                             this.m_ConnectionPoint.Unadvise(tmpSinkHelper.m_dwCookie);
                             if (n == 1)
                             {
-                                Marshal.ReleaseComObject(this.m_ConnectionPoint);
                                 this.m_ConnectionPoint = null;
                                 this.m_aEventSinkHelpers = null;
                             }
@@ -435,7 +430,6 @@ namespace landeDex
                             this.m_ConnectionPoint.Unadvise(tmpSinkHelper.m_dwCookie);
                             if (n == 1)
                             {
-                                Marshal.ReleaseComObject(this.m_ConnectionPoint);
                                 this.m_ConnectionPoint = null;
                                 this.m_aEventSinkHelpers = null;
                             }
@@ -470,7 +464,6 @@ namespace landeDex
                             this.m_ConnectionPoint.Unadvise(tmpSinkHelper.m_dwCookie);
                             if (n == 1)
                             {
-                                Marshal.ReleaseComObject(this.m_ConnectionPoint);
                                 this.m_ConnectionPoint = null;
                                 this.m_aEventSinkHelpers = null;
                             }

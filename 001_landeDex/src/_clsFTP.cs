@@ -64,5 +64,11 @@ namespace landeDex
         bool RemoveDirectory([MarshalAs(UnmanagedType.BStr)] ref string sDirectory);
         [DispId(0x60070027), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         bool RenameFile([MarshalAs(UnmanagedType.BStr)] ref string sExisting, [MarshalAs(UnmanagedType.BStr)] ref string sNewName);
+        string HostName { get; set; }
+        string UserName { get; set; }
+        string Password { get; set; }
+        bool PassiveMode { get; set; }
+        nb_TransferType TransferType { get; set; }
+        clsDirectoryList Directory { get; }
     }
 }
