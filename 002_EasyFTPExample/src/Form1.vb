@@ -26,6 +26,24 @@ Public Class Form1
         oFrmDialog = Nothing
     End Sub
 
+    Private Sub cmdConnect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        oFTP.HostName = txtHost.Text
+        oFTP.UserName = txtUserName.Text
+        oFTP.Password = txtPassword.Text
+        oFTP.set_FTPPort(CInt(txtFTPPort.Text))
+        oFTP.PassiveMode = chkPassive.Checked
+        If optASCII.Checked Then
+            oFTP.TransferType = landeDex.nb_TransferType.nb_ASCII
+        Else
+            oFTP.TransferType = landeDex.nb_TransferType.nb_Binary
+        End If
+        lstLocal.Tag = txtInitLocal.Text
+        If oFTP.connect() Then
+            If txtInit.Text <> "" Then oFTP.SetCurrDirectory(txtInit.Text)
+            cmdRefresh.PerformClick()
+        End If
+    End Sub
+
     Private Sub cmdDisconnect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDisconnect.Click
         oFTP.Disconnect()
     End Sub
@@ -74,6 +92,7 @@ Public Class Form1
         Dim oFile As System.IO.FileInfo
         ' lstLocal.Tag must name an existing folder, or GetDirectories and GetFiles throw.
         Dim d As New System.IO.DirectoryInfo(CStr(lstLocal.Tag))
+        lstLocal.Items.Clear()
 
         ' Folders are added before files. Only folders get ImageIndex 0 and the "<DIR>" size text.
         For Each oDir In d.GetDirectories()
@@ -230,11 +249,15 @@ Public Class Form1
 
 
     Private Sub lstLocal_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstLocal.DoubleClick
-        Me.cmdPut.PerformClick()
+        ' Run once the list has let go of the mouse, so that a click during the transfer reaches
+        ' the Cancel buttons.
+        Me.BeginInvoke(New MethodInvoker(AddressOf Me.cmdPut.PerformClick))
     End Sub
 
     Private Sub lstRemote_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstRemote.DoubleClick
-        Me.cmdGet.PerformClick()
+        ' Run once the list has let go of the mouse, so that a click during the transfer reaches
+        ' the Cancel buttons.
+        Me.BeginInvoke(New MethodInvoker(AddressOf Me.cmdGet.PerformClick))
     End Sub
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
