@@ -16,7 +16,10 @@ namespace landeDex.Tests
         public const string User = "tester", Password = "secret";
         public readonly string Root = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName());
         public readonly int Port;
-        private readonly int m_ProcessId;
+        /// <summary>
+        /// Held for the life of the fixture, so that its reader keeps draining the server's log.
+        /// </summary>
+        private readonly Process m_Process;
 
         public FtpServer() : this(User)
         {
@@ -29,11 +32,10 @@ namespace landeDex.Tests
             free.Start();
             Port = ((IPEndPoint) free.LocalEndpoint).Port;
             free.Stop();
-            Process server = Process.Start(new ProcessStartInfo("/usr/bin/python3",
+            m_Process = Process.Start(new ProcessStartInfo("/usr/bin/python3",
                 $"-m pyftpdlib -i 127.0.0.1 -p {Port} -w -d {Root} -u {user} -P {Password}")
                 { UseShellExecute = false, RedirectStandardError = true });
-            server.BeginErrorReadLine();
-            m_ProcessId = server.Id;
+            m_Process.BeginErrorReadLine();
             for (int tries = 0; ; tries++)
             {
                 try
@@ -65,7 +67,7 @@ namespace landeDex.Tests
 
         public void Dispose()
         {
-            Process.GetProcessById(m_ProcessId).Kill();
+            Process.GetProcessById(m_Process.Id).Kill();
             Directory.Delete(Root, true);
         }
     }
