@@ -115,6 +115,7 @@ Public Class WindowTests
     <Fact>
     Public Sub DownloadShowsProgressAndClosesItOnSuccess()
         Remote("down.bin", 300000)
+        File.WriteAllText(local & "here.txt", "")
         Connect()
         Choose(f.lstRemote, "down.bin")
         Dim seen As String = Nothing
@@ -127,6 +128,7 @@ Public Class WindowTests
         Assert.Empty(ProgressWindows())
         Assert.Equal(File.ReadAllBytes(Remote("down.bin")), File.ReadAllBytes(local & "down.bin"))
         Row(f.lstLocal, "down.bin")
+        Row(f.lstLocal, "here.txt")
     End Sub
 
     <Fact>
@@ -234,8 +236,13 @@ Public Class WindowTests
 
     <Fact>
     Public Sub ClosingTheWindowEndsWithoutAnError()
+        Dim thrown As Exception = Nothing
+        Dim handler As Threading.ThreadExceptionEventHandler = Sub(sender, e) thrown = e.Exception
         Connect()
+        AddHandler Application.ThreadException, handler
         f.Close()
+        RemoveHandler Application.ThreadException, handler
         Assert.True(f.IsDisposed)
+        Assert.Null(thrown)
     End Sub
 End Class
