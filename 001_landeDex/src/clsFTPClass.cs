@@ -210,34 +210,17 @@ namespace landeDex
             return Run("", () => Regex.Match(Send("PWD"), "\"(.*)\"").Groups[1].Value.Replace("\"\"", "\""));
         }
         [DispId(0x60070023)]
-        public virtual bool SetCurrDirectory([MarshalAs(UnmanagedType.BStr)] ref string sDir)
-        {
-            string dir = sDir;
-            return Run(false, () => { Send("CWD " + dir); return true; });
-        }
+        public virtual bool SetCurrDirectory([MarshalAs(UnmanagedType.BStr)] ref string sDir) => Command("CWD " + sDir);
         [DispId(0x60070024)]
-        public virtual bool DeleteFile([MarshalAs(UnmanagedType.BStr)] ref string sRemote)
-        {
-            string remote = sRemote;
-            return Run(false, () => { Send("DELE " + remote); return true; });
-        }
+        public virtual bool DeleteFile([MarshalAs(UnmanagedType.BStr)] ref string sRemote) => Command("DELE " + sRemote);
         [DispId(0x60070025)]
-        public virtual bool CreateDirectory([MarshalAs(UnmanagedType.BStr)] ref string sDirectory)
-        {
-            string dir = sDirectory;
-            return Run(false, () => { Send("MKD " + dir); return true; });
-        }
+        public virtual bool CreateDirectory([MarshalAs(UnmanagedType.BStr)] ref string sDirectory) => Command("MKD " + sDirectory);
         [DispId(0x60070026)]
-        public virtual bool RemoveDirectory([MarshalAs(UnmanagedType.BStr)] ref string sDirectory)
-        {
-            string dir = sDirectory;
-            return Run(false, () => { Send("RMD " + dir); return true; });
-        }
+        public virtual bool RemoveDirectory([MarshalAs(UnmanagedType.BStr)] ref string sDirectory) => Command("RMD " + sDirectory);
         [DispId(0x60070027)]
         public virtual bool RenameFile([MarshalAs(UnmanagedType.BStr)] ref string sExisting, [MarshalAs(UnmanagedType.BStr)] ref string sNewName)
         {
-            string existing = sExisting, newName = sNewName;
-            return Run(false, () => { Send("RNFR " + existing); Send("RNTO " + newName); return true; });
+            return Command("RNFR " + sExisting) && Command("RNTO " + sNewName);
         }
 
         public virtual string HostName { get; set; } = "";
@@ -374,6 +357,18 @@ namespace landeDex
             byte[] line = Encoding.UTF8.GetBytes(command + "\r\n");
             m_Control.GetStream().Write(line, 0, line.Length);
             return ReadReply();
+        }
+
+        /// <summary>
+        /// Sends one command whose positive reply is all the caller needs.
+        /// </summary>
+        private bool Command(string command)
+        {
+            return Run(false, () =>
+            {
+                Send(command);
+                return true;
+            });
         }
 
         private void Close()
