@@ -180,6 +180,7 @@ Public Class Form1
     Private Sub cmdGet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdGet.Click
 
         If lstRemote.SelectedItems.Count = 0 OrElse lstRemote.SelectedItems(0) Is Nothing Then Exit Sub
+        If lstRemote.SelectedItems(0).Text = ".." Then Exit Sub
         ' Cancel is enabled only while the transfer call is running and is disabled again right
         ' after it.
         cmdCancel.Enabled = True
@@ -202,7 +203,7 @@ Public Class Form1
 
     Private Sub cmdPut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPut.Click
         If lstLocal.SelectedItems.Count = 0 Then Exit Sub
-        If lstLocal.SelectedItems(0).Selected And lstLocal.SelectedItems(0).ImageIndex <> 1 Then
+        If lstLocal.SelectedItems(0).Selected And lstLocal.SelectedItems(0).ImageIndex <> 0 Then
             cmdCancel.Enabled = True
             If chkTransfer.Checked = True Then
                 oFrmDialog = New frmDialog

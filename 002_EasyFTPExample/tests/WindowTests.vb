@@ -117,6 +117,9 @@ Public Class WindowTests
         Remote("down.bin", 300000)
         File.WriteAllText(local & "here.txt", "")
         Connect()
+        Choose(f.lstRemote, "..")
+        f.cmdGet.PerformClick()
+        Assert.Empty(ProgressWindows())
         Choose(f.lstRemote, "down.bin")
         Dim seen As String = Nothing
         Dim timer As New Timer With {.Interval = 10}
@@ -134,7 +137,12 @@ Public Class WindowTests
     <Fact>
     Public Sub DoubleClickingALocalFileUploadsIt()
         File.WriteAllText(local & "up.txt", "uploaded")
+        Directory.CreateDirectory(local & "folder")
         Connect()
+        Choose(f.lstLocal, "folder")
+        f.cmdPut.PerformClick()
+        Assert.DoesNotContain("Error", f.txtMessage.Text)
+        Assert.Empty(ProgressWindows())
         Choose(f.lstLocal, "up.txt")
         GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.lstLocal, {EventArgs.Empty})
         Application.DoEvents()
