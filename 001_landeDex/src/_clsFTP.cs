@@ -4,7 +4,7 @@ namespace landeDex
     using System.Runtime.CompilerServices;
     using System.Runtime.InteropServices;
 
-    [ComImport, Guid("1C8CA57B-B3FD-4CDB-A94D-128167D8D8B1"), TypeLibType((short) 0x10d0)]
+    [ComImport, Guid("1C8CA57B-B3FD-4CDB-A94D-128167D8D8B1"), TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDual | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
     public interface _clsFTP
     {
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x60070011)]
