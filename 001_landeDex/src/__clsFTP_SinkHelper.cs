@@ -35,11 +35,11 @@ namespace landeDex
         /// Arguments pass through by ref, so a value the handler assigns is written back into the
         /// caller's variables.
         /// </summary>
-        public void TransferProgress(ref decimal a, ref decimal b) => m_TransferProgressDelegate?.Invoke(ref a, ref b);
+        public void TransferProgress(ref decimal lCurrentBytes, ref decimal lTotalBytes) => m_TransferProgressDelegate?.Invoke(ref lCurrentBytes, ref lTotalBytes);
 
         public void Cancelled() => m_CancelledDelegate?.Invoke();
 
-        public void FTPError(ref int a, ref string b) => m_FTPErrorDelegate?.Invoke(ref a, ref b);
+        public void FTPError(ref int ErrorNumber, ref string Description) => m_FTPErrorDelegate?.Invoke(ref ErrorNumber, ref Description);
 
         public void Connected() => m_ConnectedDelegate?.Invoke();
 
@@ -47,7 +47,7 @@ namespace landeDex
 
         public void GetPutSuccess() => m_GetPutSuccessDelegate?.Invoke();
 
-        public void FTPEvent(ref int a, ref string b) => m_FTPEventDelegate?.Invoke(ref a, ref b);
+        public void FTPEvent(ref int EventNumber, ref string Description) => m_FTPEventDelegate?.Invoke(ref EventNumber, ref Description);
 
         /// <summary>
         /// Internal, so only this assembly builds sinks; every delegate starts null and the cookie
