@@ -41,9 +41,9 @@ namespace landeDex
         private void Init()
         {
             IConnectionPoint tmpConnectionPoint = null;
-            Guid tmp_guid = new Guid(new byte[] { 0xa7, 0xa8, 170, 170, 109, 0x51, 230, 70, 0x8d, 0xd6, 14, 60, 0x6c, 0x60, 0xf7, 0x57 });
+            Guid tmp_guid = typeof(__clsFTP).GUID;
             this.m_ConnectionPointContainer.FindConnectionPoint(ref tmp_guid, out tmpConnectionPoint);
-            this.m_ConnectionPoint = (IConnectionPoint) tmpConnectionPoint;
+            this.m_ConnectionPoint = tmpConnectionPoint;
             this.m_aEventSinkHelpers = new ArrayList();
         }
 
