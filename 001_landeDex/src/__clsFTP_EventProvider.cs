@@ -250,7 +250,7 @@ namespace landeDex
                         // Sinks for other events hold null here and are skipped. Delegate.Equals
                         // matches on the same target and method, so a newly created delegate for
                         // the same method and object still matches.
-                        if ((tmpSinkHelper.m_TransferProgressDelegate != null) && ((bool) (tmpSinkHelper.m_TransferProgressDelegate.Equals((__clsFTP_TransferProgressEventHandler) value))))
+                        if ((tmpSinkHelper.m_TransferProgressDelegate != null) && tmpSinkHelper.m_TransferProgressDelegate.Equals(value))
                         {
                             // The loop breaks right after RemoveAt, so the shifted indices and the
                             // stale n are never used.
@@ -288,7 +288,7 @@ namespace landeDex
                     for (int i = 0; i < n; i++)
                     {
                         __clsFTP_SinkHelper tmpSinkHelper = (__clsFTP_SinkHelper) this.m_aEventSinkHelpers[i];
-                        if ((tmpSinkHelper.m_CancelledDelegate != null) && ((bool) (tmpSinkHelper.m_CancelledDelegate.Equals((__clsFTP_CancelledEventHandler) value))))
+                        if ((tmpSinkHelper.m_CancelledDelegate != null) && tmpSinkHelper.m_CancelledDelegate.Equals(value))
                         {
                             this.m_aEventSinkHelpers.RemoveAt(i);
                             this.m_ConnectionPoint.Unadvise(tmpSinkHelper.m_dwCookie);
@@ -322,7 +322,7 @@ namespace landeDex
                     for (int i = 0; i < n; i++)
                     {
                         __clsFTP_SinkHelper tmpSinkHelper = (__clsFTP_SinkHelper) this.m_aEventSinkHelpers[i];
-                        if ((tmpSinkHelper.m_FTPErrorDelegate != null) && ((bool) (tmpSinkHelper.m_FTPErrorDelegate.Equals((__clsFTP_FTPErrorEventHandler) value))))
+                        if ((tmpSinkHelper.m_FTPErrorDelegate != null) && tmpSinkHelper.m_FTPErrorDelegate.Equals(value))
                         {
                             this.m_aEventSinkHelpers.RemoveAt(i);
                             this.m_ConnectionPoint.Unadvise(tmpSinkHelper.m_dwCookie);
@@ -356,7 +356,7 @@ namespace landeDex
                     for (int i = 0; i < n; i++)
                     {
                         __clsFTP_SinkHelper tmpSinkHelper = (__clsFTP_SinkHelper) this.m_aEventSinkHelpers[i];
-                        if ((tmpSinkHelper.m_ConnectedDelegate != null) && ((bool) (tmpSinkHelper.m_ConnectedDelegate.Equals((__clsFTP_ConnectedEventHandler) value))))
+                        if ((tmpSinkHelper.m_ConnectedDelegate != null) && tmpSinkHelper.m_ConnectedDelegate.Equals(value))
                         {
                             this.m_aEventSinkHelpers.RemoveAt(i);
                             this.m_ConnectionPoint.Unadvise(tmpSinkHelper.m_dwCookie);
@@ -390,7 +390,7 @@ namespace landeDex
                     for (int i = 0; i < n; i++)
                     {
                         __clsFTP_SinkHelper tmpSinkHelper = (__clsFTP_SinkHelper) this.m_aEventSinkHelpers[i];
-                        if ((tmpSinkHelper.m_DisconnectedDelegate != null) && ((bool) (tmpSinkHelper.m_DisconnectedDelegate.Equals((__clsFTP_DisconnectedEventHandler) value))))
+                        if ((tmpSinkHelper.m_DisconnectedDelegate != null) && tmpSinkHelper.m_DisconnectedDelegate.Equals(value))
                         {
                             this.m_aEventSinkHelpers.RemoveAt(i);
                             this.m_ConnectionPoint.Unadvise(tmpSinkHelper.m_dwCookie);
@@ -424,7 +424,7 @@ namespace landeDex
                     for (int i = 0; i < n; i++)
                     {
                         __clsFTP_SinkHelper tmpSinkHelper = (__clsFTP_SinkHelper) this.m_aEventSinkHelpers[i];
-                        if ((tmpSinkHelper.m_GetPutSuccessDelegate != null) && ((bool) (tmpSinkHelper.m_GetPutSuccessDelegate.Equals((__clsFTP_GetPutSuccessEventHandler) value))))
+                        if ((tmpSinkHelper.m_GetPutSuccessDelegate != null) && tmpSinkHelper.m_GetPutSuccessDelegate.Equals(value))
                         {
                             this.m_aEventSinkHelpers.RemoveAt(i);
                             this.m_ConnectionPoint.Unadvise(tmpSinkHelper.m_dwCookie);
@@ -458,7 +458,7 @@ namespace landeDex
                     for (int i = 0; i < n; i++)
                     {
                         __clsFTP_SinkHelper tmpSinkHelper = (__clsFTP_SinkHelper) this.m_aEventSinkHelpers[i];
-                        if ((tmpSinkHelper.m_FTPEventDelegate != null) && ((bool) (tmpSinkHelper.m_FTPEventDelegate.Equals((__clsFTP_FTPEventEventHandler) value))))
+                        if ((tmpSinkHelper.m_FTPEventDelegate != null) && tmpSinkHelper.m_FTPEventDelegate.Equals(value))
                         {
                             this.m_aEventSinkHelpers.RemoveAt(i);
                             this.m_ConnectionPoint.Unadvise(tmpSinkHelper.m_dwCookie);
