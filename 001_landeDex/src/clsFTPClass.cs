@@ -309,7 +309,7 @@ namespace landeDex
             }
             catch (Exception ex)
             {
-                int number = ex is SocketException ? ((SocketException) ex).ErrorCode : ex.HResult;
+                int number = ex is SocketException socketError ? socketError.ErrorCode : ex.HResult;
                 string message = ex.Message;
                 Raise(sink => sink.FTPError(ref number, ref message));
                 return failed;
