@@ -108,10 +108,10 @@ Public Class Form1
         Next
         d = Nothing
     End Sub
-    Private Function addMessage(ByVal strMessage As String)
+    Private Sub addMessage(ByVal strMessage As String)
         ' New messages are put in front, so the newest line is always at the top of the log.
         txtMessage.Text = DateAndTime.Now & " - " & strMessage & vbCrLf & txtMessage.Text
-    End Function
+    End Sub
 
     Private Sub oFTP_Connected() Handles oFTP.Connected
         addMessage("Connected")
