@@ -35,7 +35,7 @@ Partial Class Form1
     Friend WithEvents lstRemote As System.Windows.Forms.ListView
     Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
     Public WithEvents FileName As System.Windows.Forms.ColumnHeader
-    Friend WithEvents Size As System.Windows.Forms.ColumnHeader
+    Friend WithEvents FileSize As System.Windows.Forms.ColumnHeader
     Friend WithEvents Modified As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
@@ -64,7 +64,7 @@ Partial Class Form1
         Me.ColumnHeader3 = New System.Windows.Forms.ColumnHeader
         Me.lstRemote = New System.Windows.Forms.ListView
         Me.FileName = New System.Windows.Forms.ColumnHeader
-        Me.Size = New System.Windows.Forms.ColumnHeader
+        Me.FileSize = New System.Windows.Forms.ColumnHeader
         Me.Modified = New System.Windows.Forms.ColumnHeader
         Me.Panel1 = New System.Windows.Forms.Panel
         Me.Label6 = New System.Windows.Forms.Label
@@ -125,7 +125,7 @@ Partial Class Form1
         '
         'lstRemote
         '
-        Me.lstRemote.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.FileName, Me.Size, Me.Modified})
+        Me.lstRemote.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.FileName, Me.FileSize, Me.Modified})
         Me.lstRemote.Location = New System.Drawing.Point(536, 8)
         Me.lstRemote.MultiSelect = False
         Me.lstRemote.Name = "lstRemote"
@@ -139,9 +139,9 @@ Partial Class Form1
         '
         Me.FileName.Text = "Filename"
         '
-        'Size
+        'FileSize
         '
-        Me.Size.Text = "Size"
+        Me.FileSize.Text = "Size"
         '
         'Modified
         '
