@@ -18,21 +18,21 @@ namespace landeDex
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x60070017)]
         void CancelTransfer();
         [DispId(0x6803000f), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), SpecialName]
-        void set_UseLocalMachineTime(ref bool p0);
+        void set_UseLocalMachineTime(ref bool value);
         [DispId(0x6803000f), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), SpecialName]
         bool get_UseLocalMachineTime();
         [DispId(0x6803000c), SpecialName, MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         int get_FTPPort();
         [DispId(0x6803000c), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), SpecialName]
-        void set_FTPPort(ref int p0);
+        void set_FTPPort(ref int value);
         [SpecialName, MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x6803000b)]
         int get_FTPTransmitBufferSize();
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x6803000b), SpecialName]
-        void set_FTPTransmitBufferSize(ref int p0);
+        void set_FTPTransmitBufferSize(ref int value);
         [SpecialName, MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x6803000a)]
         int get_FTPReceiveBufferSize();
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), SpecialName, DispId(0x6803000a)]
-        void set_FTPReceiveBufferSize(ref int p0);
+        void set_FTPReceiveBufferSize(ref int value);
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x6007001a)]
         bool GetDirectoryListing([MarshalAs(UnmanagedType.BStr)] ref string sFilter);
         [DispId(0x6007001b), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
@@ -45,7 +45,7 @@ namespace landeDex
         [DispId(0x60070020), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         bool PutFileProgress([MarshalAs(UnmanagedType.BStr)] ref string sRemote, [MarshalAs(UnmanagedType.BStr)] ref string sLocal);
         [SpecialName, DispId(0x68030008), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
-        void set_ProxyServer([MarshalAs(UnmanagedType.BStr)] ref string p0);
+        void set_ProxyServer([MarshalAs(UnmanagedType.BStr)] ref string value);
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x68030008), SpecialName]
         [return: MarshalAs(UnmanagedType.BStr)]
         string get_ProxyServer();

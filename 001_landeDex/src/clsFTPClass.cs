@@ -62,21 +62,21 @@ namespace landeDex
         [DispId(0x60070017)]
         public virtual void CancelTransfer() => m_Cancel = true;
         [DispId(0x6803000f), SpecialName]
-        public virtual void set_UseLocalMachineTime(ref bool p0) => m_UseLocalMachineTime = p0;
+        public virtual void set_UseLocalMachineTime(ref bool value) => m_UseLocalMachineTime = value;
         [DispId(0x6803000f), SpecialName]
         public virtual bool get_UseLocalMachineTime() => m_UseLocalMachineTime;
         [DispId(0x6803000c), SpecialName]
         public virtual int get_FTPPort() => m_FTPPort;
         [DispId(0x6803000c), SpecialName]
-        public virtual void set_FTPPort(ref int p0) => m_FTPPort = p0;
+        public virtual void set_FTPPort(ref int value) => m_FTPPort = value;
         [DispId(0x6803000b), SpecialName]
         public virtual int get_FTPTransmitBufferSize() => m_FTPTransmitBufferSize;
         [DispId(0x6803000b), SpecialName]
-        public virtual void set_FTPTransmitBufferSize(ref int p0) => m_FTPTransmitBufferSize = p0;
+        public virtual void set_FTPTransmitBufferSize(ref int value) => m_FTPTransmitBufferSize = value;
         [DispId(0x6803000a), SpecialName]
         public virtual int get_FTPReceiveBufferSize() => m_FTPReceiveBufferSize;
         [DispId(0x6803000a), SpecialName]
-        public virtual void set_FTPReceiveBufferSize(ref int p0) => m_FTPReceiveBufferSize = p0;
+        public virtual void set_FTPReceiveBufferSize(ref int value) => m_FTPReceiveBufferSize = value;
         [DispId(0x6007001a)]
         public virtual bool GetDirectoryListing([MarshalAs(UnmanagedType.BStr)] ref string sFilter)
         {
@@ -172,7 +172,7 @@ namespace landeDex
             });
         }
         [DispId(0x68030008), SpecialName]
-        public virtual void set_ProxyServer([MarshalAs(UnmanagedType.BStr)] ref string p0) => m_ProxyServer = p0;
+        public virtual void set_ProxyServer([MarshalAs(UnmanagedType.BStr)] ref string value) => m_ProxyServer = value;
         [DispId(0x68030008), SpecialName]
         [return: MarshalAs(UnmanagedType.BStr)]
         public virtual string get_ProxyServer() => m_ProxyServer;
